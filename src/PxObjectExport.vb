@@ -22,9 +22,9 @@ Module PXObjectExport
                 'Format the objects data into a record to feed into the table
                 record = {pxObj.IsEnabled.ToString, pxObj.IsRunOnce.ToString, _
                          pxObj.Category.ToString, _
-                         WhenToRun.Type.ToString, _
-                         WhenToRun.Phase.ToString, _
-                         WhenToRun.Name.ToString, _
+                         WhenToRun.Type, _
+                         WhenToRun.Phase, _
+                         WhenToRun.Name, _
                          pxObj.Priority, _
                          pxObj.Name.ToString, _
                          pxObj.Description.ToString}

@@ -80,16 +80,14 @@ Public Class csvFile
 
         createNewRow = False
 
-        ' charLoc is Int16, so a source longer than 32767 characters raises an
-        ' OverflowException here.
-        For charLoc As Int16 = 1 To Len(source)
+        For charLoc As Integer = 1 To Len(source)
             ch = Mid(source, charLoc, 1)
             str = Mid(source, charLoc, 2)
             numAsc = Asc(ch)
 
             Select Case ch
                 Case Chr(34) '"
-                    If CurrentVal = "" Then
+                    If CurrentVal = "" AndAlso Not quoteStarted Then
                         'only start quote
                         quoteStarted = True
                     Else
@@ -176,7 +174,8 @@ Public Class csvFile
                 End If
                 col = 0
                 row = row + 1
-                Me._rows.Add(New Generic.List(Of String))
+                ' A line feed that ends the source opens no further row.
+                If charLoc < Len(source) Then Me._rows.Add(New Generic.List(Of String))
                 createNewRow = False
             End If
 
@@ -204,7 +203,7 @@ Public Class csvFile
         Dim ch As String
         Dim sq As String = Chr(34) 'Sets source quotes as the ASCII character for quotes
 
-        For charLoc As Int16 = 1 To Len(source)
+        For charLoc As Integer = 1 To Len(source)
             ch = Mid(source, charLoc, 1)
             Select Case ch
                 Case """"

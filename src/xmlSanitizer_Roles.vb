@@ -13,19 +13,23 @@ Module xmlSanitizer_Roles
             While (Not (reader.EndOfStream))
 
                 Dim line = reader.ReadLine()
-                ' Only the first matching case is applied to a line, so a line holding two
-                ' different markers keeps the second one.
+                ' Each marker is checked on its own, so a line holding several has them all
+                ' replaced.
                 If line.Contains("ims:") Then
                     line = line.Replace("ims:", "")
-                ElseIf line.Contains(ChrW(31)) Then
+                End If
+                If line.Contains(ChrW(31)) Then
                     ' Character 31 is the unit separator, which XML 1.0 does not allow, so it is
                     ' replaced with readable text.
                     line = line.Replace(ChrW(31), "[::UnitSeperator::]")
-                ElseIf line.Contains("imsscope:") Then
+                End If
+                If line.Contains("imsscope:") Then
                     line = line.Replace("imsscope:", "")
-                ElseIf line.Contains("imsrule:") Then
+                End If
+                If line.Contains("imsrule:") Then
                     line = line.Replace("imsrule:", "")
-                ElseIf line.Contains("imschange:") Then
+                End If
+                If line.Contains("imschange:") Then
                     line = line.Replace("imschange:", "")
                 End If
                 writer.WriteLine(line)

@@ -6,13 +6,13 @@ Imports Xunit
 Public Class RuleTests
 
     <Fact>
-    Public Sub SanitizeAppliesTheFirstMatchingRuleOfEachLine()
+    Public Sub SanitizeReplacesEveryMarkerOfEachLine()
         Dim source = Path.GetTempFileName()
         File.WriteAllText(source, String.Join(vbLf, "<ims:a imsscope:b/>", "<imsscope:c/>", "<imsrule:d/>",
                                               "<imschange:e/>", "x" & ChrW(31) & "y", "ims:" & ChrW(31)), Encoding.Unicode)
         Dim result = xmlSanitizer_Roles.Sanitize(source)
 
-        Assert.Equal({"<a imsscope:b/>", "<c/>", "<d/>", "<e/>", "x[::UnitSeperator::]y", ChrW(31)}, File.ReadAllLines(result))
+        Assert.Equal({"<a b/>", "<c/>", "<d/>", "<e/>", "x[::UnitSeperator::]y", "[::UnitSeperator::]"}, File.ReadAllLines(result))
         File.Delete(source)
         File.Delete(result)
     End Sub
@@ -77,11 +77,31 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub ExportWritesNoRowForAPolicyWithoutWhenToRun()
+    Public Sub LoadReadsBackWhatSaveWrites()
         Dim target = Path.GetTempFileName()
-        PXObjectExport.ExportCSV(New List(Of PXObject) From {New PXObject With {.Name = "idle"}}, target)
+        Dim csv As New csvFile
+        csv.addField("a")
+        csv.addField("b")
+        csv.addRecord({"", """q"""})
+        csv.addRecord({New String("x"c, 33000), "z"})
+        csv.save(target)
+        File.AppendAllText(target, vbCrLf)
 
-        Assert.DoesNotContain(vbLf, File.ReadAllText(target))
+        Dim loaded As New csvFile(target)
+
+        Assert.Equal({3, 2}, {loaded.height, loaded.width})
+        Assert.Equal({"a", "b", "", """q""", New String("x"c, 33000), "z"}, {loaded(0, 0), loaded(0, 1), loaded(1, 0), loaded(1, 1), loaded(2, 0), loaded(2, 1)})
+        File.Delete(target)
+    End Sub
+
+    <Fact>
+    Public Sub ExportWritesNoRowWithoutWhenToRunAndEmptyCellsForMissingFields()
+        Dim target = Path.GetTempFileName()
+        Dim gap As New PXObject With {.Name = "gap"}
+        gap.WhenToRun.Add(New PXObject.DataTypes.WhenToRun)
+        PXObjectExport.ExportCSV(New List(Of PXObject) From {New PXObject With {.Name = "idle"}, gap}, target)
+
+        Assert.Equal({"""False"",""False"","""","""","""","""",""-1"",""gap"","""""}, File.ReadAllLines(target).Skip(1))
         File.Delete(target)
     End Sub
 

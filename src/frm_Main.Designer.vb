@@ -40,7 +40,7 @@ Partial Class frm_Main
         '
         'ofd_Main
         '
-        Me.ofd_Main.DefaultExt = "zip"
+        Me.ofd_Main.DefaultExt = "xml"
         Me.ofd_Main.FileName = "*_roles.xml"
         Me.ofd_Main.Filter = "Roles XML|*_roles.xml|All Files|*.*"
         Me.ofd_Main.RestoreDirectory = True

@@ -30,8 +30,8 @@ Public Class frm_Main
     End Sub
 
     ''' <summary>
-    ''' Steps run in this order on the UI thread. The temporary file is deleted only after the
-    ''' export, and if any earlier step throws, the later steps do not run.
+    ''' Steps run in this order on the UI thread. The temporary file is deleted after the export,
+    ''' or when parsing or exporting throws; any other step that throws stops the later steps.
     ''' </summary>
     Private Sub btn_Export_Click(sender As Object, e As EventArgs) Handles btn_Export.Click
         Dim mDirectory As String
@@ -42,15 +42,16 @@ Public Class frm_Main
 
         statusMessage("Sanitizing XML...")
         SanitizedXMLTempFilePath = xmlSanitizer_Roles.Sanitize(tb_SourceFile.Text)
+        Try
+            statusMessage("Parcing Policy Xpress Objects")
+            PXObjects = mParser.GetPxPolicies(SanitizedXMLTempFilePath)
+            statusMessage("Parsed [" & PXObjects.Count.ToString & "] Policy Xpress Objects -- Now Exporting..")
 
-        statusMessage("Parcing Policy Xpress Objects")
-        PXObjects = mParser.GetPxPolicies(SanitizedXMLTempFilePath)
-        statusMessage("Parsed [" & PXObjects.Count.ToString & "] Policy Xpress Objects -- Now Exporting..")
-
-        PXObjectExport.ExportCSV(PXObjects, tb_DestinationFile.Text)
-
-        statusMessage("Removing temporary file...")
-        IO.File.Delete(SanitizedXMLTempFilePath)
+            PXObjectExport.ExportCSV(PXObjects, tb_DestinationFile.Text)
+        Finally
+            statusMessage("Removing temporary file...")
+            IO.File.Delete(SanitizedXMLTempFilePath)
+        End Try
 
         statusMessage("Export completed." & vbCrLf & vbTab & "Opening [" & mDirectory & "]")
 

@@ -65,7 +65,7 @@ Public Class PXObject
         ' reparsed as real WhenToRun elements. Every "]]>" in the text is removed too.
         Dim stringReader As New StringReader(StripCdataTags(whenToRunElement.ToString))
         Dim xel As XElement = XElement.Load(stringReader)
-        Dim nodes As IEnumerable(Of XElement) = From nodes2 In xel...<WhenToRun> Select nodes2
+        Dim nodes As IEnumerable(Of XElement) = From element In xel...<WhenToRun> Select element
 
         Try
             For Each node As XElement In nodes
@@ -76,15 +76,15 @@ Public Class PXObject
                 For Each attr In attributes
                     Select Case attr.@name.ToLower
                         Case Is = "type"
-                            wtr.Type = attr.Value.ToString
+                            wtr.Type = attr.Value
                         Case Is = "step"
-                            wtr.Phase = attr.Value.ToString
+                            wtr.Phase = attr.Value
                         Case Is = "eventname"
-                            wtr.Name = attr.Value.ToString
+                            wtr.Name = attr.Value
                         Case Else
                             ' A message box appears for each unknown attribute, and parsing then
                             ' continues.
-                            MsgBox("Unknown WhenToRun attribute in PXObject.parseWhenTorun [" & attr.@name.ToString & "] Value [" & attr.Value.ToString & "]", MsgBoxStyle.Information)
+                            MsgBox("Unknown WhenToRun attribute in PXObject.parseWhenTorun [" & attr.@name & "] Value [" & attr.Value & "]", MsgBoxStyle.Information)
                     End Select
                 Next
                 ' Entries are appended to the list; nothing clears it between calls.

@@ -21,13 +21,13 @@ Module PXObjectExport
             For Each WhenToRun In pxObj.WhenToRun
                 'Format the objects data into a record to feed into the table
                 record = {pxObj.IsEnabled.ToString, pxObj.IsRunOnce.ToString, _
-                         pxObj.Category.ToString, _
+                         pxObj.Category, _
                          WhenToRun.Type, _
                          WhenToRun.Phase, _
                          WhenToRun.Name, _
                          pxObj.Priority, _
-                         pxObj.Name.ToString, _
-                         pxObj.Description.ToString}
+                         pxObj.Name, _
+                         pxObj.Description}
                 'add the record to the table
                 csv.addRecord(record)
             Next
